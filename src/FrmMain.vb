@@ -108,6 +108,7 @@ Public Class FrmMain
 
             If DBHelper.ConnectionString.Trim.Length = 0 Then
                 _closeOnError = 2
+                Return
             End If
 
             'Check for valid User ID
