@@ -173,7 +173,7 @@ Public Class MonitorTests
                                      send(&H8250)
                                      Dim shown As List(Of LockScreenHelper.LockSplash) = Application.OpenForms.OfType(Of LockScreenHelper.LockSplash).ToList()
                                      lockScreens = shown.Count
-                                     covered = shown(0).Visible AndAlso shown(0).Bounds.Contains(form.Bounds)
+                                     covered = shown.All(Function(lockScreen) lockScreen.Visible AndAlso lockScreen.Bounds.Contains(form.Bounds))
                                      hidden = Not Screen.PrimaryScreen.Bounds.IntersectsWith(other.Bounds)
                                  Finally
                                      send(&H8750)
