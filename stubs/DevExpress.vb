@@ -63,7 +63,6 @@ Namespace DevExpress.Utils
 
         Friend Sub ApplyTo(control As Control)
             If Options.UseBackColor Then control.BackColor = BackColor
-            If Options.UseForeColor Then control.ForeColor = ForeColor
         End Sub
 
         Public Sub DrawString(cache As GraphicsCache, text As String, bounds As Rectangle, Optional ellipsis As Boolean = False)
