@@ -108,7 +108,7 @@ Friend Class CheckInDetail
             End If
         End If
 
-        Return MyBase.ProcessDialogKey(keyData)
+        Return MyBase.IsInputKey(keyData)
     End Function
     Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
         ' Arrow keys go to KeyDown so the container can move between cards. A handled key stops

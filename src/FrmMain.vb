@@ -106,7 +106,7 @@ Public Class FrmMain
                 End If
             Next n
 
-            If DBHelper.ConnectionString.Trim.Length = 0 Then
+            If DBHelper.ConnectionString Is Nothing OrElse DBHelper.ConnectionString.Trim.Length = 0 Then
                 _closeOnError = 2
                 Return
             End If
@@ -146,6 +146,8 @@ Public Class FrmMain
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         If _closeOnError > 0 Then
+            ' GetSettings started the refresh timer; a failed start must not query behind its message.
+            DataRefreshTimer.Enabled = False
             Select Case _closeOnError
                 Case 2
                     MessageBox.Show(Me, "Invalid Connection String.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -249,6 +251,8 @@ Public Class FrmMain
             End If
 
             SuspendLayout()
+            ' The old rows are disposed, which takes them out of the list, so their window handles are freed.
+            XtraScrollableControl1.Controls.OfType(Of Control).ToList.ForEach(Sub(row) row.Dispose())
             XtraScrollableControl1.Controls.Clear()
             XtraScrollableControl1.VerticalScroll.Enabled = False
 
@@ -287,7 +291,7 @@ Public Class FrmMain
     End Sub
     Private Sub RefreshView()
 
-        If _checkIns.Count > 0 Then
+        If _checkIns IsNot Nothing AndAlso _checkIns.Count > 0 Then
             _waitMessage.Visible = False
             XtraScrollableControl1.SelectNextControl(XtraScrollableControl1, True, False, True, True)
             If DBHelper.HasNew AndAlso Not IsActive Then
@@ -411,7 +415,7 @@ Public Class FrmMain
                 lockScreen = Nothing
                 isLocked = False
             End If
-            _formLoop.RestoreOpenFormPositions()
+            _formLoop?.RestoreOpenFormPositions()
         Else
             MyBase.WndProc(m)
         End If

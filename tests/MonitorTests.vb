@@ -1,10 +1,13 @@
 Public Class MonitorTests
+    ''' <summary>How long StartProgram watches behind a message box for a refresh that must not come.</summary>
+    Private _watchMilliseconds As Integer
+
     ''' <summary>
     ''' Runs the program as the host does and returns the first message box's text, or "listed" once the
-    ''' window has listed the check-ins; Mono's trace shows both.
+    ''' window has listed the check-ins; Mono's trace shows both, and a refresh behind the message box.
     ''' </summary>
     Private Function StartProgram(ParamArray args As String()) As String
-        Dim info As New ProcessStartInfo("mono", "--trace=M:System.Windows.Forms.MessageBox:Show,M:CheckInMonitor.FrmMain:RefreshView """ &
+        Dim info As New ProcessStartInfo("mono", "--trace=M:System.Windows.Forms.MessageBox:Show,M:CheckInMonitor.FrmMain:RefreshView,M:CheckInMonitor.FrmMain:LoadCheckIns """ &
             IO.Path.Combine(SourceFolder, "bin", "Debug", "net48", "CheckInMonitor.exe") & """ " &
             String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True}
         Using program As Process = Process.Start(info)
@@ -13,7 +16,11 @@ Public Class MonitorTests
                     Dim line As String = program.StandardOutput.ReadLine()
                     If line Is Nothing Then Return "exited"
                     If line.Contains("FrmMain:RefreshView") Then Return "listed"
-                    If line.Contains("MessageBox:Show") Then Return line.Split({"[STRING:"}, StringSplitOptions.None)(1).Split({":"c}, 2)(1)
+                    If line.Contains("MessageBox:Show") Then
+                        Dim refresh As Task(Of String) = program.StandardOutput.ReadLineAsync()
+                        Return If(refresh.Wait(_watchMilliseconds) AndAlso If(refresh.Result, "").Contains("FrmMain:LoadCheckIns"), "refreshed: ", "") &
+                            line.Split({"[STRING:"}, StringSplitOptions.None)(1).Split({":"c}, 2)(1)
+                    End If
                 Loop
             Finally
                 If Not program.HasExited Then program.Kill()
@@ -26,13 +33,16 @@ Public Class MonitorTests
         Dim connectionString As String = NewDatabase()
         Assert.Equal("listed", StartProgram(connectionString, "1", "1"))
         Assert.StartsWith("This program is intended to be launched from", StartProgram())
-        Assert.StartsWith("Invalid Connection String.", StartProgram("", "1", "1"))
+        Assert.StartsWith("Invalid Connection String.", StartProgram("abc", "1", "1"))
         Assert.StartsWith("Invalid User ID.", StartProgram(connectionString, "x", "1"))
         Assert.StartsWith("Invalid School ID.", StartProgram(connectionString, "1", "x"))
         Execute(connectionString, "UPDATE app_info SET version = '10.2.4611'")
         Assert.StartsWith("Invalid database version: 10.2.4611", StartProgram(connectionString, "1", "1"))
         Execute(connectionString, "DELETE FROM app_info")
         Assert.Equal("Invalid database version: ", StartProgram(connectionString, "1", "1"))
+        WriteSettings("RefreshSeconds=1")
+        _watchMilliseconds = 2500
+        Assert.StartsWith("Invalid Connection String.", StartProgram("", "1", "1"))
     End Sub
 
     <Fact>
@@ -86,7 +96,9 @@ Public Class MonitorTests
             Assert.Single(Cards(form))
             Assert.True(DBHelper.HasNew)
 
+            Dim shown As CheckInDetail = Cards(form).Single()
             CallProtected(form.XtraScrollableControl1, "OnDoubleClick", EventArgs.Empty)
+            Assert.True(shown.IsDisposed)
             Assert.False(DBHelper.HasNew)
             AddCheckIn(connectionString, "Bob Lee", 0)
             CallProtected(form.XtraScrollableControl1, "OnDoubleClick", EventArgs.Empty)
@@ -167,6 +179,7 @@ Public Class MonitorTests
             other.Show()
             Dim send = Sub(code As Integer) CallProtected(form, "WndProc", Message.Create(form.Handle, code, IntPtr.Zero, IntPtr.Zero))
             Dim lockScreens As Integer, covered As Boolean, hidden As Boolean
+            send(&H8750)
             ' Runs in the lock screen's message loop, as the host's next messages would.
             form.BeginInvoke(Sub()
                                  Try
