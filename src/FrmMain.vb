@@ -223,7 +223,7 @@ Public Class FrmMain
         e.Handled = True
 
     End Sub
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles DataRefreshTimer.Tick
+    Private Sub DataRefreshTimer_Tick(sender As Object, e As EventArgs) Handles DataRefreshTimer.Tick
         LoadCheckIns()
     End Sub
 
@@ -240,7 +240,7 @@ Public Class FrmMain
     ''' without querying.
     ''' </summary>
     Private Sub LoadCheckIns(Optional ByVal refreshOnly As Boolean = False)
-        Dim Top As Integer = 0
+        Dim rowTop As Integer = 0
         Try
             UseWaitCursor = True
             Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -263,13 +263,13 @@ Public Class FrmMain
                     If ci.CheckedIn IsNot Nothing Then
                         Dim cid As New CheckInDetail(ci)
 
-                        cid.Top = Top
+                        cid.Top = rowTop
                         ' Leaves room for the vertical scrollbar so it never covers a row.
                         cid.Width = XtraScrollableControl1.Width - SystemInformation.VerticalScrollBarWidth
                         cid.TabStop = False
                         ' Leaves a 1 px gap between rows: rows 60 px high get tops of 0, 61 and
                         ' 122.
-                        Top += cid.Height + 1
+                        rowTop += cid.Height + 1
 
                         AddHandler cid.Dismiss, AddressOf btnDismiss_Click
                         AddHandler cid.KeyDown, AddressOf Form_KeyDown
