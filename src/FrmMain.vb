@@ -14,9 +14,9 @@ Class DismissCheckInEventArgs : Inherits EventArgs
         'do nothing...
     End Sub
 
-    Public Sub New(ByVal checkIn As Object)
+    Public Sub New(ByVal checkIn As CheckIn)
         MyClass.New()
-        _checkIn = CType(checkIn, CheckIn)
+        _checkIn = checkIn
     End Sub
 End Class
 
@@ -39,7 +39,7 @@ Public Class FrmMain
 
 #Region " Display-Related Members "
     Private _windowInitialized As Boolean = False
-    Private _formSettingsLoaded As Object = False
+    Private _formSettingsLoaded As Boolean = False
     Private _windowBounds As Drawing.Rectangle = Drawing.Rectangle.Empty
 #End Region
 
@@ -133,7 +133,7 @@ Public Class FrmMain
     End Sub
 
     Private Sub FrmMain_GotFocus(sender As Object, e As EventArgs) Handles MyBase.GotFocus
-        FlashIcon(CType(Handle, Integer), FLASHW_STOP)
+        FlashIcon(Handle, FLASHW_STOP)
     End Sub
 
     Private Sub FrmMain_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
@@ -297,11 +297,11 @@ Public Class FrmMain
             If DBHelper.HasNew AndAlso Not IsActive Then
                 ' TRAY Or TIMERNOFG (&H2 Or &HC = &HE) flashes the taskbar button until the window
                 ' comes to the foreground. GotFocus also stops it.
-                FlashIcon(CType(Handle, Integer), FLASHW_TRAY Or FLASHW_TIMERNOFG)
+                FlashIcon(Handle, FLASHW_TRAY Or FLASHW_TIMERNOFG)
             End If
         Else
             _waitMessage.Visible = True
-            FlashIcon(CType(Handle, Integer), FLASHW_STOP)
+            FlashIcon(Handle, FLASHW_STOP)
         End If
     End Sub
     Private Sub ResizeScrollbars()
@@ -378,14 +378,14 @@ Public Class FrmMain
         Next
         Return False
     End Function
-    Private Sub FlashIcon(Handle As Integer, Flags As Integer)
+    Private Sub FlashIcon(Handle As IntPtr, Flags As Integer)
         Try
             'Make a FLASHWINFO to use with FlashWindowEx
             Dim fInfo As New FLASHWINFO
             ' cbSize must hold the structure size. A dwTimeout of 0 uses the default cursor blink
             ' rate.
             fInfo.cbSize = Runtime.InteropServices.Marshal.SizeOf(fInfo)
-            fInfo.hwnd = CType(Handle, IntPtr)
+            fInfo.hwnd = Handle
             fInfo.dwFlags = Flags
             FlashWindowEx(fInfo)
         Catch
