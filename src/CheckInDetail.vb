@@ -1,7 +1,7 @@
 Friend Class CheckInDetail
     Inherits UserControl
     Public Event Dismiss(sender As Object, e As DismissCheckInEventArgs)
-    Public Event KeyDown(sender As Object, e As KeyEventArgs)
+    Public Shadows Event KeyDown(sender As Object, e As KeyEventArgs)
 
 #Region "Member Variables"
     Private _checkIn As CheckIn = Nothing
